@@ -34,6 +34,16 @@ Friend Module RegistryTools
     Public Const HKEY_PERFORMANCE_DATA As Integer = &H80000004
     Public Const HKEY_USERS As Integer = &H80000003
 
+    Public Enum eRegKeyroot
+        HKCU = HKEY_CURRENT_USER
+        HKLM = HKEY_LOCAL_MACHINE
+    End Enum
+
+    Public Enum eOpenKeySecurity
+        KEY_ALL_ACCESS = RegistryTools.KEY_ALL_ACCESS
+        KEY_READ = RegistryTools.KEY_READ
+    End Enum
+
     Public Const ERROR_SUCCESS As Short = 0
     ''' <summary>
     ''' -1 doubles as "no handle". The Get functions treat hKey = -1 as an unopened key and return
