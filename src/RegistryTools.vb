@@ -106,7 +106,7 @@ Friend Module RegistryTools
 
         OpenCreateRegKey = ERROR_FAIL
 
-        lRetVal = RegCreateKeyEx(KeyRoot, KeyName, 0&, vbNullString, REG_OPTION_NON_VOLATILE, KEY_ALL_ACCESS, 0&, hKey, lpdwDisposition)
+        lRetVal = RegCreateKeyEx(KeyRoot, KeyName, 0&, "", REG_OPTION_NON_VOLATILE, KEY_ALL_ACCESS, 0&, hKey, lpdwDisposition)
 
         If lRetVal = ERROR_SUCCESS Then
             OpenCreateRegKey = hKey
@@ -126,7 +126,7 @@ Friend Module RegistryTools
 
         SetRegKeyValue = ERROR_FAIL
 
-        lRetVal = RegCreateKeyEx(KeyRoot, KeyName, 0&, vbNullString, REG_OPTION_NON_VOLATILE, KEY_ALL_ACCESS, 0&, hKey, lpdwDisposition)
+        lRetVal = RegCreateKeyEx(KeyRoot, KeyName, 0&, "", REG_OPTION_NON_VOLATILE, KEY_ALL_ACCESS, 0&, hKey, lpdwDisposition)
 
         lpcbData = KEY_DWORD_SIZE
         ' Four null characters give the query room for one DWORD.
@@ -163,7 +163,7 @@ Friend Module RegistryTools
 
         SetRegKeyValueString = ERROR_FAIL
 
-        lRetVal = RegCreateKeyEx(KeyRoot, KeyName, 0&, vbNullString, REG_OPTION_NON_VOLATILE, KEY_ALL_ACCESS, 0&, hKey, 0&)
+        lRetVal = RegCreateKeyEx(KeyRoot, KeyName, 0&, "", REG_OPTION_NON_VOLATILE, KEY_ALL_ACCESS, 0&, hKey, 0&)
 
         lRetVal = RegQueryValueEx(hKey, lpValueName, 0&, REG_SZ, lpData, lpcbData)
         Select Case lRetVal
