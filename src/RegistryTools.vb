@@ -71,7 +71,7 @@ Friend Module RegistryTools
 
     Public Declare Function RegEnumValue Lib "advapi32" Alias "RegEnumValueA" (ByVal hKey As Integer, ByVal dwIndex As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpValueName As String, ByRef lpcbValue As Integer, ByVal lpReserved As Integer, ByRef lpType As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpData As String, ByRef lpcbData As Integer) As Integer
 
-    Public Declare Function RegEnumKeyEx Lib "advapi32" Alias "RegEnumKeyExA" (ByVal hKey As Integer, ByVal dwIndex As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpSubKeyName As String, ByRef lpcbName As Integer, ByVal lpReserved As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpClass As String, ByRef lpcbClass As Integer, ByRef lpTime As Integer) As Integer
+    Public Declare Function RegEnumKeyEx Lib "advapi32" Alias "RegEnumKeyExA" (ByVal hKey As Integer, ByVal dwIndex As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpSubKeyName As String, ByRef lpcbName As Integer, ByVal lpReserved As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpClass As String, ByRef lpcbClass As Integer, ByRef lpTime As Long) As Integer
 
     Public Declare Function RegCloseKey Lib "advapi32" (ByVal hKey As Integer) As Integer
 
@@ -168,13 +168,13 @@ Friend Module RegistryTools
         lRetVal = RegQueryValueEx(hKey, lpValueName, 0&, REG_SZ, lpData, lpcbData)
         Select Case lRetVal
             Case ERROR_SUCCESS
-                lRetVal = RegSetValueExString(hKey, lpValueName, 0, REG_SZ, lpValue, Len(lpValue))
+                lRetVal = RegSetValueExString(hKey, lpValueName, 0, REG_SZ, lpValue, Len(lpValue) + 1)
             ' A stored string longer than the 4-byte probe buffer reports 234 rather than success,
             ' so it must also lead to the write.
             Case 234 ' ERROR_MORE_DATA.  Data was truncated
-                lRetVal = RegSetValueExString(hKey, lpValueName, 0, REG_SZ, lpValue, Len(lpValue))
+                lRetVal = RegSetValueExString(hKey, lpValueName, 0, REG_SZ, lpValue, Len(lpValue) + 1)
             Case 2 ' ERROR_FILE_NOT_FOUND
-                lRetVal = RegSetValueExString(hKey, lpValueName, 0, REG_SZ, lpValue, Len(lpValue))
+                lRetVal = RegSetValueExString(hKey, lpValueName, 0, REG_SZ, lpValue, Len(lpValue) + 1)
                 If (lRetVal <> ERROR_SUCCESS) Then MsgBox("Could not set registry entry. Error:" & Str(lRetVal))
             Case Else
                 MsgBox("Unexpected Registry Return Value:" & Str(lRetVal))
@@ -224,10 +224,10 @@ Friend Module RegistryTools
             lRetVal = RegQueryValueEx(hKey, SubKeyRef, 0, dwType, Ans, Length)
             If lRetVal = ERROR_SUCCESS Then
 
-                ' Length includes the terminating null for text, so a buffer whose last character
-                ' is still null has its final counted character dropped; a 1024-character buffer
-                ' filled to the end is kept whole.
-                If "" & ChrW(0) = Right(Ans, 1) Then
+                ' Length includes the terminating null for text, so the final counted character is
+                ' dropped when it is that null; text stored without one, and a DWORD's high byte
+                ' other than zero, are kept whole.
+                If "" & ChrW(0) = Right(Left(Ans, Length), 1) Then
                     Ans = Left(Ans, Length - 1)
                 Else
                     Ans = Left(Ans, Length)
@@ -244,9 +244,10 @@ Friend Module RegistryTools
                     Case REG_DWORD
 
                         ' The bytes are read from last to first, so the most significant byte of
-                        ' the little-endian DWORD comes first.
+                        ' the little-endian DWORD comes first, two hex digits each.
+                        KeyVal = ""
                         For i = Len(Ans) To 1 Step -1
-                            KeyVal = KeyVal & Hex(Asc(Mid(Ans, i, 1)))
+                            KeyVal = KeyVal & Right("0" & Hex(Asc(Mid(Ans, i, 1))), 2)
                         Next i
 
                         KeyVal = String.Format("&h" & KeyVal)
@@ -273,8 +274,8 @@ Friend Module RegistryTools
 
         GetRegKeyValueLong = False
 
-        '	Set Length to max length of expected return string
-        Length = 1024
+        ' The size of the Integer that the API writes into
+        Length = 4
         If hKey <> -1 Then
             lRetVal = RegQueryValueExLong(hKey, SubKeyRef, 0, dwType, KeyVal, Length)
             If lRetVal = ERROR_SUCCESS Then
@@ -311,7 +312,7 @@ Friend Module RegistryTools
             lRetVal = RegEnumValue(hKey, index, RefStr, ValueLength, 0, dwType, Ans, Length)
 
             If lRetVal = ERROR_SUCCESS Then
-                If "" & ChrW(0) = Right(Ans, 1) Then
+                If "" & ChrW(0) = Right(Left(Ans, Length), 1) Then
                     Ans = Left(Ans, Length - 1)
                 Else
                     Ans = Left(Ans, Length)
@@ -331,8 +332,9 @@ Friend Module RegistryTools
 
                     Case REG_DWORD
 
+                        KeyVal = ""
                         For i = Len(Ans) To 1 Step -1
-                            KeyVal = KeyVal & Hex(Asc(Mid(Ans, i, 1)))
+                            KeyVal = KeyVal & Right("0" & Hex(Asc(Mid(Ans, i, 1))), 2)
                         Next i
 
                         KeyVal = String.Format("&h" & KeyVal)

@@ -15,6 +15,10 @@ Public Class RegistryToolsTests
             Assert.Equal(ERROR_SUCCESS, SetRegKeyValueString(HKEY_CURRENT_USER, KeyPath, "Text", text))
             Dim hKey As Integer = OpenRegKey(HKEY_CURRENT_USER, KeyPath, 0, KEY_READ)
             Assert.True(GetRegKeyValue(hKey, "Text", value))
+            ' The stored size counts the terminating null, as REG_SZ asks.
+            Dim size As Integer = 0
+            RegQueryValueEx(hKey, "Text", 0, 0, "", size)
+            Assert.Equal(Len(text) + 1, size)
             CloseRegKey(hKey)
             Assert.Equal(text, value)
         Next
@@ -31,12 +35,25 @@ Public Class RegistryToolsTests
             CloseRegKey(hKey)
             Assert.Equal(number, value)
         Next
+        ' The string reader gives a DWORD as hex, two digits a byte, whatever the variable held.
+        Dim text As String = "old"
+        SetRegKeyValue(HKEY_CURRENT_USER, KeyPath, "Flags", &H1020304)
+        Dim hCount As Integer = OpenRegKey(HKEY_CURRENT_USER, KeyPath)
+        Assert.True(GetRegKeyValue(hCount, "Flags", text))
+        Assert.Equal("&h01020304", text)
+        ' A string is no DWORD, and is not written past the Integer that is read into.
+        Dim beside(1) As Integer
+        SetRegKeyValueString(HKEY_CURRENT_USER, KeyPath, "Text", "C:\Data\ProfileData.mdb")
+        Assert.False(GetRegKeyValueLong(hCount, "Text", beside(0)))
+        Assert.Equal(0, beside(1))
+        CloseRegKey(hCount)
     End Sub
 
     <Fact>
     Public Sub ValuesAndSubkeysAreListedUntilFalse()
         SetRegKeyValueString(HKEY_CURRENT_USER, KeyPath, "Second", "two")
         SetRegKeyValueString(HKEY_CURRENT_USER, KeyPath, "First", "one")
+        SetRegKeyValue(HKEY_CURRENT_USER, KeyPath, "Third", &H1020304)
         OpenCreateRegKey(HKEY_CURRENT_USER, KeyPath & "\Child1")
         OpenCreateRegKey(HKEY_CURRENT_USER, KeyPath & "\Child2")
         Dim hKey As Integer = OpenRegKey(HKEY_CURRENT_USER, KeyPath)
@@ -45,7 +62,7 @@ Public Class RegistryToolsTests
         Do While GetNextRegKeyValue(hKey, listed.Count, name, value)
             listed.Add(name & "=" & value)
         Loop
-        Assert.Equal({"First=one", "Second=two"}, listed)
+        Assert.Equal({"First=one", "Second=two", "Third=&h01020304"}, listed)
         listed.Clear()
         Do While GetNextRegKey(hKey, listed.Count, name)
             listed.Add(name)

@@ -2,9 +2,10 @@
  * It holds only the eight registry functions that RegistryTools declares. Each key is a folder
  * under the folder that REGISTRY_ROOT names, one folder per predefined root (HKEY_CURRENT_USER
  * and the rest); each value is a file in its key's folder: its type as a number on the first
- * line, then its data (the text of a REG_SZ, the decimal number of a REG_DWORD, else the bytes).
- * Strings come from Mono as UTF-8, and RegistryTools counts them in characters, so the sizes of
- * REG_SZ and REG_EXPAND_SZ data are counted in characters here.
+ * line, then its data (the text of a REG_SZ, with its terminating null only where the writer
+ * counted it, the decimal number of a REG_DWORD, else the bytes). Strings come from Mono as
+ * UTF-8, and RegistryTools counts them in characters, so the sizes of REG_SZ and REG_EXPAND_SZ
+ * data are counted in characters here.
  * Build: gcc -shared -fPIC -o libadvapi32.so advapi32.c */
 #include <dirent.h>
 #include <stdint.h>
@@ -65,14 +66,11 @@ static int is_folder(const char *path) {
 
 static int is_text(int type) { return type == REG_SZ || type == REG_EXPAND_SZ; }
 
-/* Bytes taken by the first n characters of UTF-8 text, stopping at its null. */
+/* Bytes taken by the first n characters of UTF-8 text, its null among them when counted. */
 static size_t utf8_bytes(const char *s, long n) {
     size_t i = 0;
-    while (s[i] && n > 0) {
-        i++;
+    while (n-- > 0 && s[i++])
         while ((s[i] & 0xC0) == 0x80) i++;
-        n--;
-    }
     return i;
 }
 
@@ -100,8 +98,6 @@ static int read_value(const char *path, int32_t *type, char **data, size_t *len)
         uint32_t dword = (uint32_t)strtoul(*data, NULL, 10);
         memcpy(*data, &dword, 4);
         *len = 4;
-    } else if (is_text(*type)) {
-        (*len)++; /* its terminating null */
     }
     return ERROR_SUCCESS;
 }
@@ -233,7 +229,7 @@ int32_t RegEnumValueA(int32_t hKey, int32_t dwIndex, char *lpValueName, int32_t 
 }
 
 int32_t RegEnumKeyExA(int32_t hKey, int32_t dwIndex, char *lpName, int32_t *lpcbName,
-                      int32_t lpReserved, char *lpClass, int32_t *lpcbClass, int32_t *lpftLastWriteTime) {
+                      int32_t lpReserved, char *lpClass, int32_t *lpcbClass, int64_t *lpftLastWriteTime) {
     char buf[4096], name[1024];
     const char *folder = key_folder(hKey, buf, sizeof buf);
     if (!folder) return ERROR_INVALID_HANDLE;
