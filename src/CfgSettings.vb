@@ -329,6 +329,7 @@ Friend Class CfgSettings
                     .Text = "Not present"
                     .BackColor = SystemColors.GrayText
                     .Enabled = False
+                    tempPathToDemandData = .Text
                 End If
             End With
 
@@ -370,6 +371,7 @@ Friend Class CfgSettings
                     .Text = "Not present"
                     .BackColor = SystemColors.GrayText
                     .Enabled = False
+                    tempDemandProvider = .Text
                 End If
             End With
             With cmdDemandBrowse
@@ -539,13 +541,17 @@ Failure:
         On Error GoTo Failure
         Dim ikey As Integer = RegistryTools.OpenRegKey(RegistryTools.eRegKeyroot.HKCU, AU_REG_KEY_PATH & m_sProductVersion & DB_KEY, 0, RegistryTools.eOpenKeySecurity.KEY_READ)
         If RegistryTools.GetRegKeyValue(ikey, key, GetRegValue) Then
+            RegistryTools.CloseRegKey(ikey)
             Exit Function
         Else
+            RegistryTools.CloseRegKey(ikey)
             ikey = RegistryTools.OpenRegKey(RegistryTools.eRegKeyroot.HKLM, AU_REG_KEY_PATH & m_sProductVersion & DB_KEY, 0, RegistryTools.eOpenKeySecurity.KEY_READ)
             If RegistryTools.GetRegKeyValue(ikey, key, GetRegValue) Then
+                RegistryTools.CloseRegKey(ikey)
                 Exit Function
             End If
         End If
+        RegistryTools.CloseRegKey(ikey)
         Exit Function
 Failure:
         Err.Raise(Err.Number, "ATUEditorHost:CfgSettings.GetRegValue", Err.Description)
@@ -686,6 +692,7 @@ Failure:
             MsgBox("Could not set keys in HKEY_CURRENT_USER, error code was : " & iOpenLocalMachineKey, MsgBoxStyle.OkOnly, "Error setting locations")
         Else
             UpdateKeys(iOpenLocalMachineKey)
+            RegistryTools.CloseRegKey(iOpenLocalMachineKey)
 
             'Check if any changed were made to profile,tariff,demand
             If ((ProfileDB.Text = tempPathToProfileData) And (cboProProvider.Text = tempProfileProvider)) Then
@@ -719,6 +726,7 @@ Failure:
                 Exit Function
             Else
                 UpdateKeys(iOpenLocalMachineKey)
+                RegistryTools.CloseRegKey(iOpenLocalMachineKey)
             End If
         End If
 
