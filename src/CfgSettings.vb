@@ -1,9 +1,9 @@
 Friend Class CfgSettings
     Inherits System.Windows.Forms.Form
     '--------------------------------------------------------------------------
-    'Constants for resource file
-    Private Const OracleProviderString As Short = 1
-    Private Const AccessProviderString As Short = 0
+    ' Positions of the providers in the provider boxes
+    Private Const OracleProviderIndex As Short = 1
+    Private Const AccessProviderIndex As Short = 0
 
     ''' <summary>
     ''' Written for UID and APID when authentication is off, and compared in Load. It is the
@@ -19,7 +19,7 @@ Friend Class CfgSettings
     ''' </summary>
     Private Const AU_REG_KEY_PATH As String = "Software\BelneLia\Aspen Utilities\"
     Private Const DB_KEY As String = "\Databases"
-    Private Const INTERFACE_Renamed As String = "Interface"
+    Private Const [INTERFACE] As String = "Interface"
     Private Const DEMAND As String = "Demand"
     Private Const Profile As String = "Profile"
     Private Const TARIFF As String = "Tariff"
@@ -91,7 +91,7 @@ Friend Class CfgSettings
     ''' UpdateKeys store "null" for both.
     ''' </summary>
     Private Sub CheckProvider()
-        If (cboProProvider.SelectedIndex = OracleProviderString) Or (cboTarProvider.SelectedIndex = OracleProviderString) Or (cboDemProvider.SelectedIndex = OracleProviderString) Then
+        If (cboProProvider.SelectedIndex = OracleProviderIndex) Or (cboTarProvider.SelectedIndex = OracleProviderIndex) Or (cboDemProvider.SelectedIndex = OracleProviderIndex) Then
             chkAuthentication.Enabled = True
             chkAuthentication.CheckState = System.Windows.Forms.CheckState.Checked
         Else
@@ -104,14 +104,14 @@ Friend Class CfgSettings
     ''' Greys or whitens the credential boxes. The text stays in them and is ignored at save time
     ''' only when authentication is unchecked.
     ''' </summary>
-    Private Sub ChangeAuthBoxes(ByRef switch_Renamed As Boolean)
+    Private Sub ChangeAuthBoxes(ByRef switchOn As Boolean)
 
-        lblUserID.Enabled = switch_Renamed
-        lblPassword.Enabled = switch_Renamed
-        txtCurrUserID.Enabled = switch_Renamed
-        txtCurrPassword.Enabled = switch_Renamed
+        lblUserID.Enabled = switchOn
+        lblPassword.Enabled = switchOn
+        txtCurrUserID.Enabled = switchOn
+        txtCurrPassword.Enabled = switchOn
 
-        If Not switch_Renamed Then
+        If Not switchOn Then
             txtCurrPassword.BackColor = SystemColors.GrayText
             txtCurrUserID.BackColor = SystemColors.GrayText
         Else
@@ -267,10 +267,10 @@ Friend Class CfgSettings
         Dim strTarPath As String
         Dim strProfilePath As String
         Dim strICPath As String
-        Dim strIPPath As String
-        Dim strPPath As String
-        Dim strTPath As String
-        Dim strICPPath As String
+        Dim strICProvider As String
+        Dim strDemProvider As String
+        Dim strProProvider As String
+        Dim strTarProvider As String
         Dim strUID As String
         Dim strAPID As String
 
@@ -287,16 +287,16 @@ Friend Class CfgSettings
 
 
         strDemPath = GetRegValue(KeyString(eDBBits.eBDemand, eAUKeyType.eAUKeyData))
-        strPPath = GetRegValue(KeyString(eDBBits.eBDemand, eAUKeyType.eAUKeyProvider))
+        strDemProvider = GetRegValue(KeyString(eDBBits.eBDemand, eAUKeyType.eAUKeyProvider))
 
         strProfilePath = GetRegValue(KeyString(eDBBits.eBProfile, eAUKeyType.eAUKeyData))
-        strTPath = GetRegValue(KeyString(eDBBits.eBProfile, eAUKeyType.eAUKeyProvider))
+        strProProvider = GetRegValue(KeyString(eDBBits.eBProfile, eAUKeyType.eAUKeyProvider))
 
         strTarPath = GetRegValue(KeyString(eDBBits.eBTariff, eAUKeyType.eAUKeyData))
-        strICPPath = GetRegValue(KeyString(eDBBits.eBTariff, eAUKeyType.eAUKeyProvider))
+        strTarProvider = GetRegValue(KeyString(eDBBits.eBTariff, eAUKeyType.eAUKeyProvider))
 
         strICPath = GetRegValue(KeyString(eDBBits.eBInterface, eAUKeyType.eAUKeyData))
-        strIPPath = GetRegValue(KeyString(eDBBits.eBInterface, eAUKeyType.eAUKeyProvider))
+        strICProvider = GetRegValue(KeyString(eDBBits.eBInterface, eAUKeyType.eAUKeyProvider))
 
         strUID = GetRegValue(AUDC_UID)
         strAPID = GetRegValue(AUDC_APID)
@@ -336,17 +336,17 @@ Friend Class CfgSettings
             With cboProProvider
                 .Items.Add("Microsoft.ACE.OLEDB.12.0;")
                 .Items.Add("OraOLEDB.Oracle;")
-                .Text = strTPath
+                .Text = strProProvider
             End With
 
             With cboTarProvider
                 .Items.Add("Microsoft.ACE.OLEDB.12.0;")
                 .Items.Add("OraOLEDB.Oracle;")
-                .Text = strICPPath
+                .Text = strTarProvider
             End With
 
-            tempProfileProvider = strTPath
-            tempTariffProvider = strICPPath
+            tempProfileProvider = strProProvider
+            tempTariffProvider = strTarProvider
 
 
             'get provider from demand provider key
@@ -447,23 +447,23 @@ Friend Class CfgSettings
         Dim EncryptDecrypt As New ATPConnEncrypt
 
         On Error GoTo Failure
-        RegistryTools.SetRegKeyValueString(hKey, "Databases", INTERFACE_Renamed, InterfaceDB.Text)
+        RegistryTools.SetRegKeyValueString(hKey, "Databases", [INTERFACE], InterfaceDB.Text)
         RegistryTools.SetRegKeyValueString(hKey, "Databases", "ProfileData", ProfileDB.Text)
         RegistryTools.SetRegKeyValueString(hKey, "Databases", "TariffData", txtTarDBLocation.Text)
-        RegistryTools.SetRegKeyValueString(hKey, "Databases", "ProfilesProvider", Check4Colon(cboProProvider.Text))
-        RegistryTools.SetRegKeyValueString(hKey, "Databases", "TariffProvider", Check4Colon(cboTarProvider.Text))
+        RegistryTools.SetRegKeyValueString(hKey, "Databases", "ProfilesProvider", Check4Semicolon(cboProProvider.Text))
+        RegistryTools.SetRegKeyValueString(hKey, "Databases", "TariffProvider", Check4Semicolon(cboTarProvider.Text))
         RegistryTools.SetRegKeyValueString(hKey, "Databases", "InterfaceProvider", "Microsoft.ACE.OLEDB.12.0;")
         If txtDemDBLocation.Text <> "Not present" Then
             RegistryTools.SetRegKeyValueString(hKey, "Databases", "DemandData", txtDemDBLocation.Text)
-            RegistryTools.SetRegKeyValueString(hKey, "Databases", "DemandProvider", Check4Colon(cboDemProvider.Text))
+            RegistryTools.SetRegKeyValueString(hKey, "Databases", "DemandProvider", Check4Semicolon(cboDemProvider.Text))
         End If
 
         If chkAuthentication.CheckState = System.Windows.Forms.CheckState.Checked Then
-            ' Check4Colon runs before encryption, so a user ID "abc" is stored as the encryption
+            ' Check4Semicolon runs before encryption, so a user ID "abc" is stored as the encryption
             ' of "abc;". Load shows it back with the ";" attached, and saving again leaves it
             ' unchanged.
-            RegistryTools.SetRegKeyValueString(hKey, "Databases", AUDC_UID, EncryptDecrypt.Encrypt(Check4Colon(txtCurrUserID.Text)))
-            RegistryTools.SetRegKeyValueString(hKey, "Databases", AUDC_APID, EncryptDecrypt.Encrypt(Check4Colon(txtCurrPassword.Text)))
+            RegistryTools.SetRegKeyValueString(hKey, "Databases", AUDC_UID, EncryptDecrypt.Encrypt(Check4Semicolon(txtCurrUserID.Text)))
+            RegistryTools.SetRegKeyValueString(hKey, "Databases", AUDC_APID, EncryptDecrypt.Encrypt(Check4Semicolon(txtCurrPassword.Text)))
         Else
             RegistryTools.SetRegKeyValueString(hKey, "Databases", AUDC_UID, NullString)
             RegistryTools.SetRegKeyValueString(hKey, "Databases", AUDC_APID, NullString)
@@ -479,12 +479,12 @@ Failure:
     ''' "OraOLEDB.Oracle;", "OraOLEDB.Oracle;" is kept as is, and an empty string becomes ";".
     ''' DelimLength must equal the length of OraDelimiter.
     ''' </summary>
-    Private Function Check4Colon(ByVal mString As String) As String
+    Private Function Check4Semicolon(ByVal mString As String) As String
 
         If Strings.Right(mString, DelimLength) <> OraDelimiter Then
-            Check4Colon = mString + OraDelimiter
+            Check4Semicolon = mString + OraDelimiter
         Else
-            Check4Colon = mString
+            Check4Semicolon = mString
         End If
 
     End Function
@@ -502,7 +502,7 @@ Failure:
             Case eDBBits.eBDemand
                 strCategory = DEMAND
             Case eDBBits.eBInterface
-                strCategory = INTERFACE_Renamed
+                strCategory = [INTERFACE]
             Case eDBBits.eBProfile
                 strCategory = Profile
             Case eDBBits.eBTariff
@@ -683,16 +683,16 @@ Failure:
     ''' Always writes HKCU, and writes HKLM as well only when "Set for all users" is checked.
     ''' </summary>
     Public Function UpdateRegistry()
-        Dim iOpenLocalMachineKey As Integer
+        Dim iOpenVersionKey As Integer
 
         ' Opens the version key without DB_KEY. UpdateKeys writes into its "Databases" subkey, so
         ' the values land on the same path Load reads.
-        iOpenLocalMachineKey = RegistryTools.OpenRegKey(RegistryTools.eRegKeyroot.HKCU, AU_REG_KEY_PATH & m_sProductVersion, 0, RegistryTools.eOpenKeySecurity.KEY_ALL_ACCESS)
-        If iOpenLocalMachineKey = -1 Then
-            MsgBox("Could not set keys in HKEY_CURRENT_USER, error code was : " & iOpenLocalMachineKey, MsgBoxStyle.OkOnly, "Error setting locations")
+        iOpenVersionKey = RegistryTools.OpenRegKey(RegistryTools.eRegKeyroot.HKCU, AU_REG_KEY_PATH & m_sProductVersion, 0, RegistryTools.eOpenKeySecurity.KEY_ALL_ACCESS)
+        If iOpenVersionKey = -1 Then
+            MsgBox("Could not set keys in HKEY_CURRENT_USER, error code was : " & iOpenVersionKey, MsgBoxStyle.OkOnly, "Error setting locations")
         Else
-            UpdateKeys(iOpenLocalMachineKey)
-            RegistryTools.CloseRegKey(iOpenLocalMachineKey)
+            UpdateKeys(iOpenVersionKey)
+            RegistryTools.CloseRegKey(iOpenVersionKey)
 
             'Check if any changed were made to profile,tariff,demand
             If ((ProfileDB.Text = tempPathToProfileData) And (cboProProvider.Text = tempProfileProvider)) Then
@@ -720,13 +720,13 @@ Failure:
         If chkAllUsers.CheckState Then
             ' HKLM is written after HKCU. If this open fails, the per-user values are already
             ' saved and the form still closes.
-            iOpenLocalMachineKey = RegistryTools.OpenRegKey(RegistryTools.eRegKeyroot.HKLM, AU_REG_KEY_PATH & m_sProductVersion, 0, RegistryTools.eOpenKeySecurity.KEY_ALL_ACCESS)
-            If iOpenLocalMachineKey = -1 Then
+            iOpenVersionKey = RegistryTools.OpenRegKey(RegistryTools.eRegKeyroot.HKLM, AU_REG_KEY_PATH & m_sProductVersion, 0, RegistryTools.eOpenKeySecurity.KEY_ALL_ACCESS)
+            If iOpenVersionKey = -1 Then
                 MsgBox("Could not set keys in HKEY_LOCAL_MACHINE: Please ensure you have administrative priveleges", MsgBoxStyle.OkOnly, "Error setting locations")
                 Exit Function
             Else
-                UpdateKeys(iOpenLocalMachineKey)
-                RegistryTools.CloseRegKey(iOpenLocalMachineKey)
+                UpdateKeys(iOpenVersionKey)
+                RegistryTools.CloseRegKey(iOpenVersionKey)
             End If
         End If
 
