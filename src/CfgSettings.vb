@@ -149,7 +149,6 @@ Friend Class CfgSettings
                 ' above, so the box gets its old text back, or the example path if it was empty.
                 .ShowDialog()
                 .RestoreDirectory = True
-                Dim cancel As Boolean = True
                 txtDemDBLocation.Text = .FileName
             End With
         Catch excep As System.Exception
@@ -175,7 +174,6 @@ Friend Class CfgSettings
                 ' As in the demand browse, cancelling puts back the preset FileName.
                 .ShowDialog()
                 .RestoreDirectory = True
-                Dim cancel As Boolean = True
                 InterfaceDB.Text = .FileName
             End With
         Catch excep As System.Exception
@@ -198,7 +196,6 @@ Friend Class CfgSettings
                 ' On Cancel, SelectedPath keeps the value set above, so ModFile keeps its old text
                 ' or gets the default folder.
                 .ShowDialog()
-                Dim cancel As Boolean = True
                 ModFile.Text = .SelectedPath
             End With
         Catch excep As System.Exception
@@ -223,7 +220,6 @@ Friend Class CfgSettings
                 ' As in the demand browse, cancelling puts back the preset FileName.
                 .ShowDialog()
                 .RestoreDirectory = True
-                Dim cancel As Boolean = True
                 ProfileDB.Text = .FileName
             End With
         Catch excep As System.Exception
@@ -249,7 +245,6 @@ Friend Class CfgSettings
                 ' As in the demand browse, cancelling puts back the preset FileName.
                 .ShowDialog()
                 .RestoreDirectory = True
-                Dim cancel As Boolean = True
                 txtTarDBLocation.Text = .FileName
             End With
         Catch excep As System.Exception

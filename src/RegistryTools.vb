@@ -90,8 +90,7 @@ Friend Module RegistryTools
     ''' The close result is ignored.
     ''' </summary>
     Public Sub CloseRegKey(ByVal hKey As Integer)
-        Dim lRetVal As Integer
-        lRetVal = RegCloseKey(hKey)
+        RegCloseKey(hKey)
     End Sub
 
     ''' <summary>
@@ -391,9 +390,7 @@ Friend Module RegistryTools
     ''' </summary>
     Function DeleteRegKey(ByVal KeyRoot As Integer, ByVal KeyName As String) As Integer
 
-        Dim RetVal As Integer
-        RetVal = RegDeleteKey(KeyRoot, KeyName)
-        DeleteRegKey = RetVal
+        DeleteRegKey = RegDeleteKey(KeyRoot, KeyName)
 
     End Function
 
