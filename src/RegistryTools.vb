@@ -11,9 +11,9 @@ Friend Module RegistryTools
     Public Const KEY_CREATE_LINK As Integer = &H20
     ''' <summary>
     ''' The bits do not overlap, so the sum equals their OR: 1+2+4+8+16+32+&amp;H20000 =
-    ''' &amp;H2003F. The Double is converted to Integer where it is passed as samDesired.
+    ''' &amp;H2003F.
     ''' </summary>
-    Public Const KEY_ALL_ACCESS As Double = KEY_QUERY_VALUE + KEY_SET_VALUE + KEY_CREATE_SUB_KEY + KEY_ENUMERATE_SUB_KEYS + KEY_NOTIFY + KEY_CREATE_LINK + READ_CONTROL
+    Public Const KEY_ALL_ACCESS As Integer = KEY_QUERY_VALUE + KEY_SET_VALUE + KEY_CREATE_SUB_KEY + KEY_ENUMERATE_SUB_KEYS + KEY_NOTIFY + KEY_CREATE_LINK + READ_CONTROL
 
     Private Const REG_OPTION_NON_VOLATILE As Short = 0
     ''' <summary>
@@ -226,7 +226,7 @@ Friend Module RegistryTools
                 ' Length includes the terminating null for text, so the final counted character is
                 ' dropped when it is that null; text stored without one, and a DWORD's high byte
                 ' other than zero, are kept whole.
-                If "" & ChrW(0) = Right(Left(Ans, Length), 1) Then
+                If vbNullChar = Right(Left(Ans, Length), 1) Then
                     Ans = Left(Ans, Length - 1)
                 Else
                     Ans = Left(Ans, Length)
@@ -249,7 +249,7 @@ Friend Module RegistryTools
                             KeyVal = KeyVal & Right("0" & Hex(Asc(Mid(Ans, i, 1))), 2)
                         Next i
 
-                        KeyVal = String.Format("&h" & KeyVal)
+                        KeyVal = "&h" & KeyVal
                         GetRegKeyValue = True
                         Exit Function
                 End Select
@@ -311,7 +311,7 @@ Friend Module RegistryTools
             lRetVal = RegEnumValue(hKey, index, RefStr, ValueLength, 0, dwType, Ans, Length)
 
             If lRetVal = ERROR_SUCCESS Then
-                If "" & ChrW(0) = Right(Left(Ans, Length), 1) Then
+                If vbNullChar = Right(Left(Ans, Length), 1) Then
                     Ans = Left(Ans, Length - 1)
                 Else
                     Ans = Left(Ans, Length)
@@ -336,7 +336,7 @@ Friend Module RegistryTools
                             KeyVal = KeyVal & Right("0" & Hex(Asc(Mid(Ans, i, 1))), 2)
                         Next i
 
-                        KeyVal = String.Format("&h" & KeyVal)
+                        KeyVal = "&h" & KeyVal
 
                 End Select
 
