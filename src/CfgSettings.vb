@@ -296,9 +296,9 @@ Friend Class CfgSettings
         strUID = GetRegValue(AUDC_UID)
         strAPID = GetRegValue(AUDC_APID)
 
-        ' Continues if either hive opened; -1 marks a failed open. If both fail, no field is
-        ' filled and the provider lists stay empty.
-        If Not (iOpenMSAUKeyHKCU = -1) Or Not (iOpenMSAUKeyHKLM = -1) Then
+        ' Continues if either hive opened; ERROR_FAIL marks a failed open. If both fail, no field
+        ' is filled and the provider lists stay empty.
+        If Not (iOpenMSAUKeyHKCU = RegistryTools.ERROR_FAIL) Or Not (iOpenMSAUKeyHKLM = RegistryTools.ERROR_FAIL) Then
             InterfaceDB.Text = strICPath
             ProfileDB.Text = strProfilePath
             txtTarDBLocation.Text = strTarPath
@@ -683,7 +683,7 @@ Failure:
         ' Opens the version key without DB_KEY. UpdateKeys writes into its "Databases" subkey, so
         ' the values land on the same path Load reads.
         iOpenVersionKey = RegistryTools.OpenRegKey(RegistryTools.eRegKeyroot.HKCU, AU_REG_KEY_PATH & m_sProductVersion, 0, RegistryTools.eOpenKeySecurity.KEY_ALL_ACCESS)
-        If iOpenVersionKey = -1 Then
+        If iOpenVersionKey = RegistryTools.ERROR_FAIL Then
             MsgBox("Could not set keys in HKEY_CURRENT_USER, error code was : " & iOpenVersionKey, MsgBoxStyle.OkOnly, "Error setting locations")
         Else
             UpdateKeys(iOpenVersionKey)
@@ -716,7 +716,7 @@ Failure:
             ' HKLM is written after HKCU. If this open fails, the per-user values are already
             ' saved and the form still closes.
             iOpenVersionKey = RegistryTools.OpenRegKey(RegistryTools.eRegKeyroot.HKLM, AU_REG_KEY_PATH & m_sProductVersion, 0, RegistryTools.eOpenKeySecurity.KEY_ALL_ACCESS)
-            If iOpenVersionKey = -1 Then
+            If iOpenVersionKey = RegistryTools.ERROR_FAIL Then
                 MsgBox("Could not set keys in HKEY_LOCAL_MACHINE: Please ensure you have administrative priveleges", MsgBoxStyle.OkOnly, "Error setting locations")
                 Exit Function
             Else

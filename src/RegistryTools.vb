@@ -217,7 +217,7 @@ Friend Module RegistryTools
 
         GetRegKeyValue = False
 
-        If hKey <> -1 Then
+        If hKey <> ERROR_FAIL Then
             Length = 1024
             Ans = New String(ChrW(0), Length)
             lRetVal = RegQueryValueEx(hKey, SubKeyRef, 0, dwType, Ans, Length)
@@ -275,7 +275,7 @@ Friend Module RegistryTools
 
         ' The size of the Integer that the API writes into
         Length = 4
-        If hKey <> -1 Then
+        If hKey <> ERROR_FAIL Then
             lRetVal = RegQueryValueExLong(hKey, SubKeyRef, 0, dwType, KeyVal, Length)
             If lRetVal = ERROR_SUCCESS Then
                 If dwType = REG_DWORD Then
@@ -302,7 +302,7 @@ Friend Module RegistryTools
 
         GetNextRegKeyValue = False
 
-        If hKey <> -1 Then
+        If hKey <> ERROR_FAIL Then
 
             Length = 1024
             Ans = New String(ChrW(0), Length)
@@ -364,7 +364,7 @@ Friend Module RegistryTools
 
         GetNextRegKey = False
 
-        If hKey <> -1 Then
+        If hKey <> ERROR_FAIL Then
 
             Length = 1024
             RefStr = New String(ChrW(0), Length)
