@@ -41,7 +41,7 @@ Friend Class ATPConnEncrypt
         Encrypt = strEncrypted
     End Function
 
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
         'key values to be supplied
         intBuffer(0) = 0
         intBuffer(1) = 0
@@ -62,13 +62,13 @@ Friend Class ATPConnEncrypt
     End Sub
     Public Sub New()
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
 
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
     End Sub
     Protected Overrides Sub Finalize()
-        Class_Terminate_Renamed()
+        Class_Terminate()
         MyBase.Finalize()
     End Sub
 End Class
